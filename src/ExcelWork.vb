@@ -172,6 +172,136 @@ Err:
     End Function
 
     ''' <summary>
+    ''' ブック FileName のシート SheetName から StartCellName:EndCellName の範囲を読み、罫線・斜線・文字を
+    ''' MakeLine と MakeText にする。座標は範囲の左上（AxisBase）からのポイントで、Yは下向き。
+    ''' 失敗したときは ErrFlg = RETERR とし、TextOut と AcadOut は何も書かない。
+    ''' </summary>
+    Public Function ExcelIn() As Integer
+        Dim xlApp As Excel.Application = Nothing
+        Dim xlBook As Excel.Workbook = Nothing
+        Dim xlSheet As Excel.Worksheet
+        Dim xlCell As Excel.Range
+        Dim xlArea As Excel.Range
+        Dim CellNum() As Integer
+        Dim DrawLine As New List(Of Hairetsu.DATA_LINE)
+        Dim PosX As Double
+        Dim PosY As Double
+        Dim X As Integer
+        Dim Y As Integer
+        Dim I As Integer
+
+        On Error GoTo ErrorHandler
+
+        'セル番地を列・行番号に変換（誤りはABCtoNumが知らせる）
+        CellNum = ABCtoNum(StartCellName, EndCellName)
+        If CellNum Is Nothing Then GoTo ErrorExit
+        Col_LeftNum = CellNum(0)
+        Raw_TopNum = CellNum(1)
+        Col_RightNum = CellNum(2)
+        Raw_BottomNum = CellNum(3)
+        GetColumns = Col_RightNum - Col_LeftNum + 1
+        GetRows = Raw_BottomNum - Raw_TopNum + 1
+        If GetWorkMem(GetRows, GetColumns) = -1 Then GoTo ErrorExit
+
+        xlApp = CreateObject("Excel.Application")
+        xlBook = xlApp.Workbooks.Open(FileName)
+        xlSheet = xlBook.Worksheets(SheetName)
+        AxisBase.ptX = xlSheet.Cells(Raw_TopNum, Col_LeftNum).Left
+        AxisBase.ptY = xlSheet.Cells(Raw_TopNum, Col_LeftNum).Top
+
+        StrNum = 0
+        I = 0
+        '行GetRowsは最終行の下辺、列GetColumnsは最終列の右辺のみ
+        For Y = 0 To GetRows
+            For X = 0 To GetColumns
+                xlCell = xlSheet.Cells(Raw_TopNum + Y, Col_LeftNum + X)
+                xlArea = xlCell.MergeArea
+                PosX = xlCell.Left - AxisBase.ptX
+                PosY = xlCell.Top - AxisBase.ptY
+                '上辺・左辺（結合セル内の辺は取らない）
+                If X < GetColumns And xlArea.Row = xlCell.Row Then
+                    GetLine(Y, X).TopLine = GetCellLine(xlCell.Borders(Excel.XlBordersIndex.xlEdgeTop), PosX, PosY, PosX + xlCell.Width, PosY)
+                    DrawLine.Add(GetLine(Y, X).TopLine)
+                End If
+                If Y < GetRows And xlArea.Column = xlCell.Column Then
+                    GetLine(Y, X).LeftLine = GetCellLine(xlCell.Borders(Excel.XlBordersIndex.xlEdgeLeft), PosX, PosY, PosX, PosY + xlCell.Height)
+                    DrawLine.Add(GetLine(Y, X).LeftLine)
+                End If
+                '斜線と文字（結合セルは左上のセルで一度だけ、結合範囲の大きさで）
+                If X < GetColumns And Y < GetRows And xlArea.Row = xlCell.Row And xlArea.Column = xlCell.Column Then
+                    With GetTskLine(I)
+                        .RigjtUpperLine = GetCellLine(xlCell.Borders(Excel.XlBordersIndex.xlDiagonalUp), PosX, PosY + xlArea.Height, PosX + xlArea.Width, PosY)
+                        .LeftUpperLine = GetCellLine(xlCell.Borders(Excel.XlBordersIndex.xlDiagonalDown), PosX, PosY, PosX + xlArea.Width, PosY + xlArea.Height)
+                        .MergeCell = xlCell.MergeCells
+                        .CellAddress = ToBase26(xlCell.Column) & xlCell.Row
+                        .Ready = True
+                        DrawLine.Add(.RigjtUpperLine)
+                        DrawLine.Add(.LeftUpperLine)
+                    End With
+                    I = I + 1
+                    If xlCell.Text <> "" Then
+                        With GetFont(StrNum)
+                            .Contains = xlCell.Text
+                            .Size = xlCell.Font.Size
+                            .Italian = xlCell.Font.Italic
+                            .WidthPst = xlCell.HorizontalAlignment
+                            .HeightPst = xlCell.VerticalAlignment
+                            .Indent = xlCell.IndentLevel
+                            .Angle = xlCell.Orientation
+                            .LeftPoint.ptX = PosX
+                            .LeftPoint.ptY = PosY
+                            .Propotion.ptX = xlArea.Width
+                            .Propotion.ptY = xlArea.Height
+                        End With
+                        StrNum = StrNum + 1
+                    End If
+                End If
+            Next X
+        Next Y
+
+        '描かれる罫線だけをJwwの線にする
+        For I = DrawLine.Count - 1 To 0 Step -1
+            If ChkLineStyle(DrawLine(I).LineStyle) = 0 Then DrawLine.RemoveAt(I)
+        Next I
+        MakeStrNum = StrNum
+        MakeLineNum = DrawLine.Count
+        If MakeWorkMem() = -1 Then GoTo ErrorExit
+        If MakeJwwText() = -1 Then GoTo ErrorExit
+        For I = 0 To MakeLineNum - 1
+            Hairetsu.MakeLine(I).StPoint.ptX = DrawLine(I).StPoint.ptX * POINT_MM
+            Hairetsu.MakeLine(I).StPoint.ptY = DrawLine(I).StPoint.ptY * POINT_MM
+            Hairetsu.MakeLine(I).EnPoint.ptX = DrawLine(I).EnPoint.ptX * POINT_MM
+            Hairetsu.MakeLine(I).EnPoint.ptY = DrawLine(I).EnPoint.ptY * POINT_MM
+            Hairetsu.MakeLine(I).LineStyle = GetJwwLineStyle(DrawLine(I).LineStyle)
+            Hairetsu.MakeLine(I).Thickness = GetJwwLineThickness(DrawLine(I).Thickness)
+        Next I
+
+        xlBook.Close(False)
+        xlApp.Quit()
+        Return RETOK
+
+ErrorHandler:
+        MessageBox.Show("Excelファイルの読み込みが出来ませんでした。" & vbCrLf & "変換を中止します。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+ErrorExit:
+        If xlBook IsNot Nothing Then xlBook.Close(False)
+        If xlApp IsNot Nothing Then xlApp.Quit()
+        ErrFlg = RETERR
+        Return RETERR
+    End Function
+
+    ''' <summary>
+    ''' セルの罫線を始点・終点（ポイント）とともに取得する。
+    ''' </summary>
+    Private Function GetCellLine(ByVal xlBorder As Excel.Border, ByVal StX As Double, ByVal StY As Double, ByVal EnX As Double, ByVal EnY As Double) As Hairetsu.DATA_LINE
+        GetCellLine.LineStyle = xlBorder.LineStyle
+        GetCellLine.Thickness = xlBorder.Weight
+        GetCellLine.StPoint.ptX = StX
+        GetCellLine.StPoint.ptY = StY
+        GetCellLine.EnPoint.ptX = EnX
+        GetCellLine.EnPoint.ptY = EnY
+    End Function
+
+    ''' <summary>
     ''' Sizes the input arrays for a table of Y rows by X columns. Returns 1 on success, or -1 after
     ''' showing a message.
     ''' </summary>

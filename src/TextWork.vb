@@ -186,6 +186,7 @@ Public Class TextWork
         If sChkA = 0 Then
             MessageBox.Show("JWW書き出しデータに問題があります。", "読み込みエラー",
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ErrFlg = RETERR
             Exit Sub
         End If
 

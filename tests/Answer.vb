@@ -1,0 +1,56 @@
+''' <summary>
+''' 表示されるメッセージボックスに、順に指定のボタン（Yes/No/OK）で答え、その見出しを記録する。
+''' </summary>
+Friend Class Answer
+    Implements IDisposable
+    Private WithEvents Tmr As New Timer With {.Interval = 50}
+    Private ReadOnly Replies() As String
+    Public ReadOnly Captions As New List(Of String)
+
+    Public Sub New(ParamArray Replies() As String)
+        Me.Replies = Replies
+        Tmr.Start()
+    End Sub
+
+    Private Sub Tmr_Tick(sender As Object, e As EventArgs) Handles Tmr.Tick
+        If Captions.Count >= Replies.Length Then Return
+        For Each frm As Form In Application.OpenForms
+            For Each ctl As Control In frm.Controls
+                If TypeOf ctl Is Button AndAlso ctl.Text = Replies(Captions.Count) Then
+                    Captions.Add(frm.Text)
+                    CType(ctl, Button).PerformClick()
+                    Return
+                End If
+            Next
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Tmr.Dispose()
+    End Sub
+End Class
+
+''' <summary>
+''' 作業フォルダを一時フォルダにし、Hairetsu のファイルパスをそこに向ける。
+''' </summary>
+Friend Module Work
+    Public Function NewFolder() As String
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())
+        IO.Directory.CreateDirectory(dir)
+        sFilePathJ = IO.Path.Combine(dir, "jwc_temp.txt")
+        sFilePathD = IO.Path.Combine(dir, "DATA.ini")
+        sFilePathD3 = IO.Path.Combine(dir, "DATA3.ini")
+        sFilePathD4 = IO.Path.Combine(dir, "DATA4.ini")
+        ErrFlg = 0
+        Return dir
+    End Function
+
+    Public Function Click(frm As Form, Name As String) As Form
+        CType(frm.Controls.Find(Name, True)(0), Button).PerformClick()
+        Return frm
+    End Function
+
+    Public Function Box(frm As Form, Name As String) As TextBox
+        Return CType(frm.Controls.Find(Name, True)(0), TextBox)
+    End Function
+End Module
