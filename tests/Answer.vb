@@ -13,15 +13,15 @@ Friend Class Answer
     End Sub
 
     Private Sub Tmr_Tick(sender As Object, e As EventArgs) Handles Tmr.Tick
-        If Captions.Count >= Replies.Length Then Return
+        'プログラムのフォームでないものがメッセージボックス。答えのボタンが無いとき（答え尽くしたあとも）は
+        '閉じて見出しだけを記録し、待ち続けずに見出しの比較で失敗させる
         For Each frm As Form In Application.OpenForms
-            For Each ctl As Control In frm.Controls
-                If TypeOf ctl Is Button AndAlso ctl.Text = Replies(Captions.Count) Then
-                    Captions.Add(frm.Text)
-                    CType(ctl, Button).PerformClick()
-                    Return
-                End If
-            Next
+            If frm.GetType().Assembly Is GetType(Form2).Assembly Then Continue For
+            Dim Reply As String = If(Captions.Count < Replies.Length, Replies(Captions.Count), "")
+            Captions.Add(frm.Text)
+            Dim Btn As Button = frm.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = Reply)
+            If Btn Is Nothing Then frm.Close() Else Btn.PerformClick()
+            Return
         Next
     End Sub
 
