@@ -111,18 +111,18 @@ Public Class ExcelWorkTests
 
     '誤ったセル番地・無いブックでは RETERR と ErrFlg を返し、TextOut は jwc_temp.txt を書き換えない
     <Fact>
-    Public Sub BadAddressOrSheetStopsTheOutput()
+    Public Sub BadAddressOrBookStopsTheOutput()
         NewFolder()
         IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "jwc_temp.txt"), sFilePathJ)
         Dim before As String = IO.File.ReadAllText(sFilePathJ)
         Dim TxtWork As New TextWork(sFilePathJ, sFilePathD)
         TxtWork.TextIn()
+        FileName = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "無い.xlsx")
+        SheetName = "無い"
+        EndCellName = "B2"
         For Each cell As String In {"A1B2", "A1"}
             ErrFlg = 0
-            FileName = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "無い.xlsx")
-            SheetName = "無い"
             StartCellName = cell
-            EndCellName = "B2"
             Using ans As New Answer("OK")
                 Assert.Equal(RETERR, New ExcelWork().ExcelIn())
                 Assert.Equal({"エラー"}, ans.Captions)
