@@ -54,6 +54,44 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Job2_TableIntoRunningAutoCad()
+        Dim dir As String = NewFolder()
+        FileName = IO.Path.Combine(dir, "表.xlsx")
+        Using book As New XLWorkbook()
+            Dim sheet As IXLWorksheet = book.AddWorksheet("表")
+            sheet.Column(1).Width = 10
+            sheet.Row(1).Height = 20
+            sheet.Cell("A1").Value = "品名"
+            sheet.Cell("A1").Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
+            sheet.Range("A1:B2").Style.Border.OutsideBorder = XLBorderStyleValues.Thin
+            sheet.Range("A1:B2").Style.Border.InsideBorder = XLBorderStyleValues.Thin
+            sheet.Cell("B2").Style.Border.LeftBorder = XLBorderStyleValues.Dashed
+            book.SaveAs(FileName)
+        End Using
+        SheetName = "表"
+        StartCellName = "A1"
+        EndCellName = "B2"
+        StrPrptn = 1
+        AcadScl = 1 / Val("50")
+        Dim ModelSpace As AutoCAD.AcadModelSpace = GetObject(, "AutoCAD.Application").ActiveDocument.ModelSpace
+        Dim Drawn As Integer = ModelSpace.Entities.Count
+
+        Dim TxtWork As New TextWork(sFilePathJ, sFilePathD)
+        Assert.Equal(RETOK, New ExcelWork().ExcelIn())
+        TxtWork.AcadOut()
+
+        '列Aは56.25pt、列Bは48pt、行1は20pt、行2は15pt。ポイント×0.35mm÷(1/50)、Yは負。文字の高さは3.85mm÷(1/50)
+        Dim Entities As IEnumerable(Of String) = ModelSpace.Entities.Skip(Drawn).Select(Function(e) String.Join(" ",
+            CType(e, Object()).Select(Function(v) If(TypeOf v Is Double(), String.Join(" ", CType(v, Double())), CStr(v)))))
+        Assert.Equal({"品名 492.1875 -253.75 0 192.5",
+            "0 0 0 984.375 0 0 ByLayer", "0 0 0 0 -350 0 ByLayer",
+            "984.375 0 0 1824.375 0 0 ByLayer", "984.375 0 0 984.375 -350 0 ByLayer", "1824.375 0 0 1824.375 -350 0 ByLayer",
+            "0 -350 0 984.375 -350 0 ByLayer", "0 -350 0 0 -612.5 0 ByLayer",
+            "984.375 -350 0 1824.375 -350 0 ByLayer", "984.375 -350 0 984.375 -612.5 0 DASHED", "1824.375 -350 0 1824.375 -612.5 0 ByLayer",
+            "0 -612.5 0 984.375 -612.5 0 ByLayer", "984.375 -612.5 0 1824.375 -612.5 0 ByLayer"}, Entities)
+    End Sub
+
+    <Fact>
     Public Sub Job3_TableSelectionDialog()
         NewFolder()
         IO.File.WriteAllLines(sFilePathD3, {"表", "B2"})
