@@ -45,6 +45,18 @@ Friend Module Work
         Return dir
     End Function
 
+    '新しい作業フォルダのブック「表.xlsx」にシート「表」を作って書き、StartCell:EndCell を読む範囲にする
+    Public Sub WriteBook(StartCell As String, EndCell As String, Fill As Action(Of ClosedXML.Excel.IXLWorksheet))
+        FileName = IO.Path.Combine(NewFolder(), "表.xlsx")
+        Using book As New ClosedXML.Excel.XLWorkbook()
+            Fill(book.AddWorksheet("表"))
+            book.SaveAs(FileName)
+        End Using
+        SheetName = "表"
+        StartCellName = StartCell
+        EndCellName = EndCell
+    End Sub
+
     Public Function Click(frm As Form, Name As String) As Form
         CType(frm.Controls.Find(Name, True)(0), Button).PerformClick()
         Return frm

@@ -8,18 +8,12 @@ Public Class ExcelWorkTests
 
     'シート「表」を作って StartCell:EndCell を ExcelIn で読む
     Private Function ReadBook(StartCell As String, EndCell As String, Fill As Action(Of IXLWorksheet)) As ExcelWork
-        FileName = IO.Path.Combine(NewFolder(), "表.xlsx")
-        Using book As New XLWorkbook()
-            Dim sheet As IXLWorksheet = book.AddWorksheet("表")
-            sheet.Columns(1, 10).Width = 10.71
-            sheet.Rows(1, 3).Height = 40
-            sheet.Style.Font.FontSize = 10
-            Fill(sheet)
-            book.SaveAs(FileName)
-        End Using
-        SheetName = "表"
-        StartCellName = StartCell
-        EndCellName = EndCell
+        WriteBook(StartCell, EndCell, Sub(sheet)
+                                          sheet.Columns(1, 10).Width = 10.71
+                                          sheet.Rows(1, 3).Height = 40
+                                          sheet.Style.Font.FontSize = 10
+                                          Fill(sheet)
+                                      End Sub)
         Dim XlsWork As New ExcelWork
         Assert.Equal(RETOK, XlsWork.ExcelIn())
         Return XlsWork

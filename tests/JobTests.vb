@@ -6,26 +6,24 @@ Imports Xunit
 ''' </summary>
 Public Class JobTests
 
+    '列Aを10文字、行1を20ptにし、A1に「品名」、A1:B2に細線の格子
+    Private Sub Grid(sheet As IXLWorksheet)
+        sheet.Column(1).Width = 10
+        sheet.Row(1).Height = 20
+        sheet.Cell("A1").Value = "品名"
+        sheet.Range("A1:B2").Style.Border.OutsideBorder = XLBorderStyleValues.Thin
+        sheet.Range("A1:B2").Style.Border.InsideBorder = XLBorderStyleValues.Thin
+    End Sub
+
     <Fact>
     Public Sub Job1_TableIntoJwwDrawing()
-        Dim dir As String = NewFolder()
+        WriteBook("A1", "B2", Sub(sheet)
+                                  Grid(sheet)
+                                  sheet.Cell("B1").Value = "数量"
+                                  sheet.Range("A2:B2").Merge().Value = "合計"
+                                  sheet.Range("A2:B2").Style.Border.BottomBorder = XLBorderStyleValues.Thick
+                              End Sub)
         IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "jwc_temp.txt"), sFilePathJ)
-        FileName = IO.Path.Combine(dir, "表.xlsx")
-        Using book As New XLWorkbook()
-            Dim sheet As IXLWorksheet = book.AddWorksheet("表")
-            sheet.Column(1).Width = 10
-            sheet.Row(1).Height = 20
-            sheet.Cell("A1").Value = "品名"
-            sheet.Cell("B1").Value = "数量"
-            sheet.Range("A2:B2").Merge().Value = "合計"
-            sheet.Range("A1:B2").Style.Border.OutsideBorder = XLBorderStyleValues.Thin
-            sheet.Range("A1:B2").Style.Border.InsideBorder = XLBorderStyleValues.Thin
-            sheet.Range("A2:B2").Style.Border.BottomBorder = XLBorderStyleValues.Thick
-            book.SaveAs(FileName)
-        End Using
-        SheetName = "表"
-        StartCellName = "A1"
-        EndCellName = "B2"
         StrPrptn = 1
         StrClrSet = 0
         WgtCng = {1, 2, 3, 4}
@@ -55,24 +53,13 @@ Public Class JobTests
 
     <Fact>
     Public Sub Job2_TableIntoRunningAutoCad()
-        Dim dir As String = NewFolder()
-        FileName = IO.Path.Combine(dir, "表.xlsx")
-        Using book As New XLWorkbook()
-            Dim sheet As IXLWorksheet = book.AddWorksheet("表")
-            sheet.Column(1).Width = 10
-            sheet.Row(1).Height = 20
-            sheet.Cell("A1").Value = "品名"
-            sheet.Cell("A1").Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
-            sheet.Range("A1:B2").Style.Border.OutsideBorder = XLBorderStyleValues.Thin
-            sheet.Range("A1:B2").Style.Border.InsideBorder = XLBorderStyleValues.Thin
-            sheet.Cell("B2").Style.Border.LeftBorder = XLBorderStyleValues.Dashed
-            book.SaveAs(FileName)
-        End Using
-        SheetName = "表"
-        StartCellName = "A1"
-        EndCellName = "B2"
+        WriteBook("A1", "B2", Sub(sheet)
+                                  Grid(sheet)
+                                  sheet.Cell("A1").Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
+                                  sheet.Cell("B2").Style.Border.LeftBorder = XLBorderStyleValues.Dashed
+                              End Sub)
         StrPrptn = 1
-        AcadScl = 1 / Val("50")
+        AcadScl = 1 / 50
         Dim ModelSpace As AutoCAD.AcadModelSpace = GetObject(, "AutoCAD.Application").ActiveDocument.ModelSpace
         Dim Drawn As Integer = ModelSpace.Entities.Count
 
