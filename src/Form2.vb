@@ -174,9 +174,9 @@ Public Class Form2
             sArrayD4 = IO.File.ReadAllLines(sFilePathD4, System.Text.Encoding.Default)   'データの読込み
             ub = UBound(sArrayD4, 1)                    'アレイサイズを獲得
             If ub > -1 Then                             'アレイ内に既存のデータがある場合
-                ' Every line is compared with the sheet name, not only every third one. The loop
-                ' keeps going after a match, so each matching line asks separately.
-                For i = 0 To ub                         '*指定された要素数分、大きさ確保
+                ' Only every third line, the sheet name of a record, is compared. The loop keeps
+                ' going after a match, so each record with that name asks separately.
+                For i = 0 To ub Step 3                  '*指定された要素数分、大きさ確保
                     '*シート名が一致した場合、変更項目を修正する
                     fd = sArrayD4(i)                    'シート名のデータを読み込む
                     If fd = shname Then                 '指定されたシート名が既存にある場合
@@ -234,10 +234,10 @@ Public Class Form2
         ' ub > -1 means the file has at least one line.
         If ub > -1 Then                                 'アレイサイズが１以上の場合
             'シート名が同じ場合、範囲を表示し一致フラグをたてる
-            For i = 0 To ub                         '*指定された要素数分、大きさ確保
+            For i = 0 To ub Step 3                  '*指定された要素数分、大きさ確保
                 '*シート名が一致した場合、変更項目を修正する
                 If sArrayD4(i) = sname Then         '指定されたシート名がある場合
-                    ' When the name sits on one of the last two lines, this grows the array so
+                    ' When the file ends inside the record, this grows the array so
                     ' that i + 1 and i + 2 exist. The added entries are Nothing and show as empty
                     ' boxes. It also drops every later record from sArrayD4 in memory, while the
                     ' file stays as it was. Example: 4 lines with the name at index 3 give 6

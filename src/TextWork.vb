@@ -170,6 +170,7 @@ Public Class TextWork
             iScl = Val(sSclRead)      '図面尺度は数値
         End If
 
+        sChkA = 0        'hs行の有無で読み込み成功を判定し直す
         For i = 0 To UBnd
             s = sArrayJ(i)
             If Left(s, 2) = "hs" Then     '文字の基本
@@ -181,8 +182,8 @@ Public Class TextWork
             End If
         Next
 
-        ' The flag is raised by an lg line as well as by an hs line, so this message appears only
-        ' when both are missing.
+        ' The flag is set again from the hs lines alone, so this message appears whenever there is
+        ' no hs line, with or without an lg line.
         If sChkA = 0 Then
             MessageBox.Show("JWW書き出しデータに問題があります。", "読み込みエラー",
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

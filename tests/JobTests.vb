@@ -83,7 +83,7 @@ Public Class JobTests
         NewFolder()
         IO.File.WriteAllLines(sFilePathD3, {"表", "B2"})
         IO.File.WriteAllText(sFilePathD4, "")
-        Using frm As New Form2, ans As New Answer("OK")
+        Using frm As New Form2, ans As New Answer("OK", "OK")
             frm.Show()
             Assert.Equal({"表", "B2", ""}, {Box(frm, "TextBox1").Text, Box(frm, "TextBox2").Text, Box(frm, "TextBox3").Text})
             Box(frm, "TextBox3").Text = "D5"
@@ -93,9 +93,19 @@ Public Class JobTests
             Box(frm, "TextBox3").Text = ""
             Click(frm, "Button4")
             Assert.Equal({"B2", "D5"}, {Box(frm, "TextBox2").Text, Box(frm, "TextBox3").Text})
+            '記録済みの範囲と同じ名のシートも、別のシートとして後ろに記録し、その範囲を読み込む
+            Box(frm, "TextBox1").Text = "D5"
+            Box(frm, "TextBox2").Text = "A1"
+            Box(frm, "TextBox3").Text = "C3"
+            Click(frm, "Button3")
+            Assert.Equal({"表", "B2", "D5", "D5", "A1", "C3"}, IO.File.ReadAllLines(sFilePathD4, Text.Encoding.Default))
+            Box(frm, "TextBox2").Text = ""
+            Box(frm, "TextBox3").Text = ""
+            Click(frm, "Button4")
+            Assert.Equal({"A1", "C3"}, {Box(frm, "TextBox2").Text, Box(frm, "TextBox3").Text})
             Click(frm, "Button1")
             Assert.True(frm.IsDisposed)
-            Assert.Equal({"通知"}, ans.Captions)
+            Assert.Equal({"通知", "通知"}, ans.Captions)
         End Using
         AssertCancel(New Form2)
     End Sub
