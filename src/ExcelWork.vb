@@ -201,7 +201,7 @@ Err:
         Raw_BottomNum = CellNum(3)
         GetColumns = Col_RightNum - Col_LeftNum + 1
         GetRows = Raw_BottomNum - Raw_TopNum + 1
-        If GetWorkMem(GetRows, GetColumns) = -1 Then GoTo ErrorExit
+        If GetWorkMem(GetRows, GetColumns) = RETERR Then GoTo ErrorExit
 
         xlApp = CreateObject("Excel.Application")
         xlBook = xlApp.Workbooks.Open(FileName)
@@ -265,8 +265,8 @@ Err:
         Next I
         MakeStrNum = StrNum
         MakeLineNum = DrawLine.Count
-        If MakeWorkMem() = -1 Then GoTo ErrorExit
-        If MakeJwwText() = -1 Then GoTo ErrorExit
+        If MakeWorkMem() = RETERR Then GoTo ErrorExit
+        If MakeJwwText() = RETERR Then GoTo ErrorExit
         For I = 0 To MakeLineNum - 1
             Hairetsu.MakeLine(I).StPoint.ptX = DrawLine(I).StPoint.ptX * POINT_MM
             Hairetsu.MakeLine(I).StPoint.ptY = DrawLine(I).StPoint.ptY * POINT_MM
@@ -302,8 +302,8 @@ ErrorExit:
     End Function
 
     ''' <summary>
-    ''' Sizes the input arrays for a table of Y rows by X columns. Returns 1 on success, or -1 after
-    ''' showing a message.
+    ''' Sizes the input arrays for a table of Y rows by X columns. Returns RETOK on success, or
+    ''' RETERR after showing a message.
     ''' </summary>
     Private Function GetWorkMem(ByVal Y As Long, ByVal X As Long) As Integer
 
@@ -325,11 +325,10 @@ ErrorExit:
         TskMax = CellY * CellX
 
         ReDim GetTskLine(TskMax + 1)
-        GetWorkMem = 1
-        Return 1
+        Return RETOK
 ErrorHandler:
         MessageBox.Show("入力用メモリーの確保が出来ませんでした。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        Return -1
+        Return RETERR
     End Function
 
     ''' <summary>
@@ -347,10 +346,10 @@ ErrorHandler:
         ReDim Hairetsu.MakeText(MakeStrNum)
         ReDim Hairetsu.MakeLine(MakeLineNum)     '注意
 
-        Return 1
+        Return RETOK
 ErrorHandler:
         MessageBox.Show("出力用メモリーの確保が出来ませんでした。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        Return -1
+        Return RETERR
     End Function
     ''' <summary>
     ''' Builds one output text entry per font entry, choosing its anchor point inside the cell from
@@ -382,15 +381,15 @@ ErrorHandler:
         ' (top, middle, bottom); each cell holds the anchor code tested below.
         ReDim BasePoint(RowNum, ClmNum)
 
-        BasePoint(0, 0) = 6
-        BasePoint(0, 1) = 9
-        BasePoint(0, 2) = 12
-        BasePoint(1, 0) = 7
-        BasePoint(1, 1) = 10
-        BasePoint(1, 2) = 13
-        BasePoint(2, 0) = 8
-        BasePoint(2, 1) = 11
-        BasePoint(2, 2) = 14
+        BasePoint(0, 0) = JWW左上
+        BasePoint(0, 1) = JWW左中央
+        BasePoint(0, 2) = JWW左下
+        BasePoint(1, 0) = JWW中心上
+        BasePoint(1, 1) = JWW中心中央
+        BasePoint(1, 2) = JWW中心下
+        BasePoint(2, 0) = JWW右上
+        BasePoint(2, 1) = JWW右中央
+        BasePoint(2, 2) = JWW右下
 
         ' GetFont must hold at least MakeStrNum entries, or the handler below ends the conversion.
         For I = 0 To MakeStrNum - 1
@@ -404,7 +403,7 @@ ErrorHandler:
             End If
             'フォントサイズ（最大文字）
             '開始.x.yと終了.x.yとの差が最大文字(mm)だから１ポイントを 0.35mmとすればよい
-            Hairetsu.MakeText(I).Height = GetFont(I).Size * 0.35
+            Hairetsu.MakeText(I).Height = GetFont(I).Size * POINT_MM
             'フォントのプロポーション（スケール：最大文字）
             Hairetsu.MakeText(I).Propotion = 1.0
 
@@ -435,26 +434,26 @@ ErrorHandler:
 
             If Hairetsu.MakeText(I).VerticalSwitch = False Then
                 ' LeftPoint is the cell origin and Propotion its size, both in points, so each is
-                ' scaled by 0.35 to millimetres. Y grows downward as it does in the sheet. With
+                ' scaled by POINT_MM to millimetres. Y grows downward as it does in the sheet. With
                 ' ptY 0, Propotion.ptY 40 and a 3.5 mm height, UpY is 5.25, CenY 8.75 and DownY
                 ' 12.25.
-                LeftX = GetFont(I).LeftPoint.ptX * 0.35 + H4 * HP2N
-                CenX = (GetFont(I).LeftPoint.ptX + GetFont(I).Propotion.ptX / 2) * 0.35
-                RightX = (GetFont(I).LeftPoint.ptX + GetFont(I).Propotion.ptX) * 0.35 - H3 * HP2N
+                LeftX = GetFont(I).LeftPoint.ptX * POINT_MM + H4 * HP2N
+                CenX = (GetFont(I).LeftPoint.ptX + GetFont(I).Propotion.ptX / 2) * POINT_MM
+                RightX = (GetFont(I).LeftPoint.ptX + GetFont(I).Propotion.ptX) * POINT_MM - H3 * HP2N
 
-                UpY = GetFont(I).LeftPoint.ptY * 0.35 + Hairetsu.MakeText(I).Height + H1 * HP2N
-                CenY = (GetFont(I).LeftPoint.ptY + GetFont(I).Propotion.ptY / 2) * 0.35 + Hairetsu.MakeText(I).Height * 0.5
-                DownY = (GetFont(I).LeftPoint.ptY + GetFont(I).Propotion.ptY) * 0.35 - H2 * HP2N
+                UpY = GetFont(I).LeftPoint.ptY * POINT_MM + Hairetsu.MakeText(I).Height + H1 * HP2N
+                CenY = (GetFont(I).LeftPoint.ptY + GetFont(I).Propotion.ptY / 2) * POINT_MM + Hairetsu.MakeText(I).Height * 0.5
+                DownY = (GetFont(I).LeftPoint.ptY + GetFont(I).Propotion.ptY) * POINT_MM - H2 * HP2N
             Else
-                LeftX = GetFont(I).LeftPoint.ptX * 0.35 + H4 * HP2N
+                LeftX = GetFont(I).LeftPoint.ptX * POINT_MM + H4 * HP2N
                 ' For vertical text the centre and right anchors move left by the scaled character
                 ' width so the column of characters stays inside the cell.
-                CenX = (GetFont(I).LeftPoint.ptX + GetFont(I).Propotion.ptX / 2) * 0.35 - Hairetsu.MakeText(I).Height * Hairetsu.StrPrptn * 0.5
-                RightX = (GetFont(I).LeftPoint.ptX + GetFont(I).Propotion.ptX) * 0.35 - Hairetsu.MakeText(I).Height * Hairetsu.StrPrptn - H3 * HP2N
+                CenX = (GetFont(I).LeftPoint.ptX + GetFont(I).Propotion.ptX / 2) * POINT_MM - Hairetsu.MakeText(I).Height * Hairetsu.StrPrptn * 0.5
+                RightX = (GetFont(I).LeftPoint.ptX + GetFont(I).Propotion.ptX) * POINT_MM - Hairetsu.MakeText(I).Height * Hairetsu.StrPrptn - H3 * HP2N
 
-                UpY = GetFont(I).LeftPoint.ptY * 0.35 + H1 * HP2N
-                CenY = (GetFont(I).LeftPoint.ptY + GetFont(I).Propotion.ptY / 2) * 0.35
-                DownY = (GetFont(I).LeftPoint.ptY + GetFont(I).Propotion.ptY) * 0.35 - H2 * HP2N
+                UpY = GetFont(I).LeftPoint.ptY * POINT_MM + H1 * HP2N
+                CenY = (GetFont(I).LeftPoint.ptY + GetFont(I).Propotion.ptY / 2) * POINT_MM
+                DownY = (GetFont(I).LeftPoint.ptY + GetFont(I).Propotion.ptY) * POINT_MM - H2 * HP2N
             End If
 
             'インデント
@@ -503,7 +502,7 @@ ErrorHandler:
             ' through the coordinates worked out above. HolizonPstType is 0, 1 or 2 for left,
             ' centre or right, and VertiPstType is 3, 2 or 1 for top, middle or bottom.
             Select Case BasePointType
-                Case 6
+                Case JWW左上
                     Hairetsu.MakeText(I).HolizonPstType = 0
                     Hairetsu.MakeText(I).VertiPstType = 3
                     If Hairetsu.MakeText(I).VerticalSwitch = False Then
@@ -515,7 +514,7 @@ ErrorHandler:
                         Hairetsu.MakeText(I).Axis.ptY = UpY
 
                     End If
-                Case 7
+                Case JWW中心上
                     Hairetsu.MakeText(I).HolizonPstType = 1
                     Hairetsu.MakeText(I).VertiPstType = 3
                     If Hairetsu.MakeText(I).VerticalSwitch = False Then
@@ -527,7 +526,7 @@ ErrorHandler:
                         Hairetsu.MakeText(I).Axis.ptY = UpY
 
                     End If
-                Case 8
+                Case JWW右上
                     Hairetsu.MakeText(I).HolizonPstType = 2
                     Hairetsu.MakeText(I).VertiPstType = 3
                     If Hairetsu.MakeText(I).VerticalSwitch = False Then
@@ -539,7 +538,7 @@ ErrorHandler:
                         Hairetsu.MakeText(I).Axis.ptY = UpY
 
                     End If
-                Case 9
+                Case JWW左中央
                     Hairetsu.MakeText(I).HolizonPstType = 0
                     Hairetsu.MakeText(I).VertiPstType = 2
                     If Hairetsu.MakeText(I).VerticalSwitch = False Then
@@ -551,7 +550,7 @@ ErrorHandler:
                         Hairetsu.MakeText(I).Axis.ptY = CenY
 
                     End If
-                Case 10
+                Case JWW中心中央
                     Hairetsu.MakeText(I).HolizonPstType = 1
                     Hairetsu.MakeText(I).VertiPstType = 2
                     If Hairetsu.MakeText(I).VerticalSwitch = False Then
@@ -563,7 +562,7 @@ ErrorHandler:
                         Hairetsu.MakeText(I).Axis.ptY = CenY
 
                     End If
-                Case 11
+                Case JWW右中央
                     Hairetsu.MakeText(I).HolizonPstType = 2
                     Hairetsu.MakeText(I).VertiPstType = 2
                     If Hairetsu.MakeText(I).VerticalSwitch = False Then
@@ -575,7 +574,7 @@ ErrorHandler:
                         Hairetsu.MakeText(I).Axis.ptY = CenY
 
                     End If
-                Case 12
+                Case JWW左下
                     Hairetsu.MakeText(I).HolizonPstType = 0
                     Hairetsu.MakeText(I).VertiPstType = 1
                     If Hairetsu.MakeText(I).VerticalSwitch = False Then
@@ -587,7 +586,7 @@ ErrorHandler:
                         Hairetsu.MakeText(I).Axis.ptY = DownY
 
                     End If
-                Case 13
+                Case JWW中心下
                     Hairetsu.MakeText(I).HolizonPstType = 1
                     Hairetsu.MakeText(I).VertiPstType = 1
                     If Hairetsu.MakeText(I).VerticalSwitch = False Then
@@ -599,7 +598,7 @@ ErrorHandler:
                         Hairetsu.MakeText(I).Axis.ptY = DownY
 
                     End If
-                Case 14
+                Case JWW右下
 
                     Hairetsu.MakeText(I).HolizonPstType = 2
                     Hairetsu.MakeText(I).VertiPstType = 1
@@ -624,11 +623,11 @@ ErrorHandler:
                     End If
             End Select
         Next I
-        Return 1
+        Return RETOK
 ' Any error while placing a text ends the loop; entries already written stay in MakeText.
 ErrorHandler:
         MessageBox.Show("Jwwデータ形式への変換が失敗しました。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        Return -1
+        Return RETERR
     End Function
 
     ''' <summary>

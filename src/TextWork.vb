@@ -279,7 +279,7 @@ Public Class TextWork
         Dim hcdc As Double
         Dim hccc As Double
 
-        If ErrFlg = -1 Then
+        If ErrFlg = RETERR Then
             Exit Sub
         End If
 
@@ -797,7 +797,7 @@ Public Class TextWork
     ''' </summary>
     Public Sub AcadOut()
 
-        If ErrFlg = -1 Then
+        If ErrFlg = RETERR Then
             Exit Sub
         End If
         Dim newAcad As AutoCAD.AcadApplication = Nothing 'AcadApplicationオブジェクト
