@@ -82,9 +82,10 @@ Public Class ExcelWork
             ' makes the whole result 0.
             Dim d As Integer = AscW(n) - 64
             If d < 1 OrElse d > 26 Then Return 0
-            ' Decrement lowers i first, then i + 1 is read with the new i, so the exponent is the
-            ' value i had before this character; "AB" gives 1*26 + 2 = 28.
-            result += d * CLng(26 ^ Math.Max(System.Threading.Interlocked.Decrement(i), i + 1))
+            ' The exponent is the place of this character counted from the right; "AB" gives
+            ' 1*26 + 2 = 28.
+            result += d * CLng(26 ^ i)
+            i -= 1
         Next
 
         Return result
