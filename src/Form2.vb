@@ -111,10 +111,10 @@ Public Class Form2
     End Sub
     '***** 範囲記録ボタンをクリックしたとき *****
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        ' aa records the outcome. 0 means no match, 1 means a match whose overwrite was declined,
-        ' and 2 means the array was changed. Only 2 writes the file, so declining leaves the file
-        ' untouched.
-        Dim aa As Integer
+        ' Doneflg records the outcome. 0 means no match, 1 means a match whose overwrite was
+        ' declined, and 2 means the array was changed. Only 2 writes the file, so declining leaves
+        ' the file untouched.
+        Dim Doneflg As Integer
         Dim ub As Integer
         Dim stf(2) As Integer           'フラグ
         Dim fd As String                'フォーカス表示用
@@ -180,25 +180,25 @@ Public Class Form2
                     '*シート名が一致した場合、変更項目を修正する
                     fd = sArrayD4(i)                    'シート名のデータを読み込む
                     If fd = shname Then                 '指定されたシート名が既存にある場合
-                        aa = 1                              'データが既に存在する
+                        Doneflg = 1                         'データが既に存在する
                         flg = MessageBox.Show("同一のシート名が見つかりました。" _
                                     + vbCrLf + "上書きしますか？", "確認",
                                     MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                         If flg = DialogResult.Yes Then  '上書する場合
                             sArrayD4(i + 1) = hidari        '           左上表範囲をメモリーに記録
                             sArrayD4(i + 2) = migi          '           右下表範囲をメモリーに保存
-                            aa = 2                          '           完了フラグに２をセット
+                            Doneflg = 2                     '           完了フラグに２をセット
                         End If
                     End If
                 Next
-                If aa = 0 Then                          'データが存在しない場合
+                If Doneflg = 0 Then                     'データが存在しない場合
                     ' Appends one three-line record after the last index. Example: 3 existing
                     ' lines (ub = 2) grow to 6, with the new record at indexes 3 to 5.
                     ReDim Preserve sArrayD4(ub + 3)         '       指定された要素数分、大きさを確保
                     sArrayD4(ub + 1) = shname               '       シート名をメモリーに記録
                     sArrayD4(ub + 1 + 1) = hidari           '       左上表範囲をメモリーに記録
                     sArrayD4(ub + 1 + 2) = migi             '       右下表範囲をメモリーに記録
-                    aa = 2                                  '       完了フラグに２をセット
+                    Doneflg = 2                             '       完了フラグに２をセット
                 End If
             Else                                        'アレイ内に数値がない場合
                 ' An empty file gives ub = -1, so the array is built fresh as a single record.
@@ -206,9 +206,9 @@ Public Class Form2
                 sArrayD4(0) = shname                    '       シート名をメモリーに記録
                 sArrayD4(1) = hidari                    '       左上表範囲をメモリーに記録
                 sArrayD4(2) = migi                      '       右下表範囲をメモリーに記録
-                aa = 2                                  '       完了フラグに２をセット
+                Doneflg = 2                             '       完了フラグに２をセット
             End If
-            If aa = 2 Then                              '完了フラグが２になっていればファイル書込実行
+            If Doneflg = 2 Then                         '完了フラグが２になっていればファイル書込実行
                 MessageBox.Show("範囲を記録しました。", "通知")
                 ' Rewrites the whole file from the array, one element per line.
                 IO.File.WriteAllLines(sFilePathD4, sArrayD4, System.Text.Encoding.Default)
