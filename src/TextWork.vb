@@ -15,10 +15,10 @@ Public Class TextWork
     Public Property flgMsg As Boolean
 
     '      コンストラクタ
-    Public Sub New(ByVal str1 As String, ByVal str2 As String)
-        ' str1 becomes the file that TextIn reads and TextOut overwrites; str2 is only stored.
-        sFilePathJ = str1
-        sFilePathD = str2
+    Public Sub New(ByVal sPathJ As String, ByVal sPathD As String)
+        ' sPathJ becomes the file that TextIn reads and TextOut overwrites; sPathD is only stored.
+        sFilePathJ = sPathJ
+        sFilePathD = sPathD
     End Sub
 
     ''' <summary>
